@@ -1,0 +1,2 @@
+Public Class FileWindow
+End Class
