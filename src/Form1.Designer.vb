@@ -340,6 +340,7 @@ Partial Class Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.ClientSize = New System.Drawing.Size(921, 643)
         Me.Controls.Add(Me.CheckBox1)
         Me.Controls.Add(Me.DateTimePicker1)

@@ -186,6 +186,7 @@ Partial Class OpenFile
         AcceptButton = Button2
         AutoScaleDimensions = New SizeF(7F, 15F)
         AutoScaleMode = AutoScaleMode.Font
+        Font = New Font("Segoe UI", 9F)
         CancelButton = Button3
         ClientSize = New Size(518, 239)
         Controls.Add(Label7)

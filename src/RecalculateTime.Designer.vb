@@ -71,6 +71,7 @@ Partial Class RecalculateTime
         AcceptButton = Button1
         AutoScaleDimensions = New SizeF(7F, 15F)
         AutoScaleMode = AutoScaleMode.Font
+        Font = New Font("Segoe UI", 9F)
         CancelButton = Button2
         ClientSize = New Size(230, 125)
         Controls.Add(Button2)
