@@ -174,12 +174,14 @@ Public Class Form1
                         If obsw.GetMediaState(TextBox4.Text).ToString = "playing" Then
                             playlista.statusfile = 1
                             statussceny = 1
+                            tmplayer = videofile.IndexOf(playlista)
                             Exit For
                         End If
                     ElseIf obsw.GetCurrentScene().Name = TextBox6.Text Then
                         If obsw.GetMediaState(TextBox5.Text).ToString = "playing" Then
                             playlista.statusfile = 1
                             statussceny = 2
+                            tmplayer = videofile.IndexOf(playlista)
                             Exit For
                         End If
                     End If
@@ -190,6 +192,7 @@ Public Class Form1
                             If obsw.GetMediaState(TextBox5.Text).ToString = "playing" Then
                                 playlista.statusfile = 1
                                 statussceny = 2
+                                tmplayer = videofile.IndexOf(playlista)
                                 Exit For
                             End If
                         End If
@@ -215,7 +218,7 @@ Public Class Form1
                 Dim playlista As lista = videofile(tmplayer)
                 ' Type 1 is a single file, so its end goes straight to the last-entry check.
                 If playlista.typeelement = 2 Or playlista.typeelement = 3 Or playlista.typeelement = 4 Or playlista.typeelement = 5 Then
-                    If playlista.mode < playlista.getfolderfiles.Count - 1 Then
+                    If playlista.mode < playlista.getfolderfiles.Count Then
                         ' The next folder file goes into the other source and is set before that
                         ' scene is switched live. statussceny flips so the next end event is
                         ' matched against that source.
@@ -239,7 +242,7 @@ Public Class Form1
             If sourcename = TextBox5.Text Then
                 Dim playlista As lista = videofile(tmplayer)
                 If playlista.typeelement = 2 Or playlista.typeelement = 3 Or playlista.typeelement = 4 Or playlista.typeelement = 5 Then
-                    If playlista.mode < playlista.getfolderfiles.Count - 1 Then
+                    If playlista.mode < playlista.getfolderfiles.Count Then
                         Dim ismedia As MediaSourceSettings = obsw.GetMediaSourceSettings(TextBox4.Text)
                         ismedia.Media.LocalFile = playlista.getfolderfiles(playlista.mode)
                         playlista.mode += 1
@@ -323,13 +326,16 @@ Public Class Form1
 
                     End If
                 Else
+                    ' With the date filter on, rows and list positions differ: the entry's row is the
+                    ' one whose id cell points to it, and none when the entry is not shown.
+                    Dim row As DataGridViewRow = DataGridView1.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) videofile(r.Cells(4).Value) Is playlista)
                     If playlista.statusfile = 1 Then
                         Select Case statussceny
                             Case 1
                                 Try
                                     Dim tmp1 As TimeSpan = TimeSpan.FromMilliseconds(obsw.GetMediaTime(TextBox4.Text))
                                     Dim tmp As TimeSpan = TimeSpan.FromMilliseconds(obsw.GetMediaDuration(TextBox4.Text))
-                                    DataGridView1.Rows(i).Cells(0).Value = "Playing " & tmp1.ToString("hh\:mm\:ss") & " / " & tmp.ToString("hh\:mm\:ss")
+                                    If row IsNot Nothing Then row.Cells(0).Value = "Playing " & tmp1.ToString("hh\:mm\:ss") & " / " & tmp.ToString("hh\:mm\:ss")
                                 Catch ex As Exception
 
                                 End Try
@@ -337,12 +343,12 @@ Public Class Form1
                                 Try
                                     Dim tmp1 As TimeSpan = TimeSpan.FromMilliseconds(obsw.GetMediaTime(TextBox5.Text))
                                     Dim tmp As TimeSpan = TimeSpan.FromMilliseconds(obsw.GetMediaDuration(TextBox5.Text))
-                                    DataGridView1.Rows(i).Cells(0).Value = "Playing " & tmp1.ToString("hh\:mm\:ss") & " / " & tmp.ToString("hh\:mm\:ss")
+                                    If row IsNot Nothing Then row.Cells(0).Value = "Playing " & tmp1.ToString("hh\:mm\:ss") & " / " & tmp.ToString("hh\:mm\:ss")
                                 Catch ex As Exception
                                 End Try
                         End Select
                     Else
-                        DataGridView1.Rows(i).Cells(0).Value = ""
+                        If row IsNot Nothing Then row.Cells(0).Value = ""
                     End If
                 End If
                 ' Ends match the same way as starts; this only clears the playing mark and
