@@ -9,6 +9,7 @@ Imports Newtonsoft.Json.Linq
 
 Public Class OBSWebsocket
     Private socket As ClientWebSocket
+    Private receiver As Thread
     Private ReadOnly sendLock As New Object
     Private ReadOnly pending As New Dictionary(Of String, TaskCompletionSource(Of JObject))
     Private lastId As Integer
@@ -38,7 +39,7 @@ Public Class OBSWebsocket
             Throw ex.InnerException
         End Try
         socket = ws
-        Dim receiver As New Thread(Sub() ReceiveLoop(ws))
+        receiver = New Thread(Sub() ReceiveLoop(ws))
         receiver.IsBackground = True
         receiver.Start()
         Try
@@ -55,6 +56,7 @@ Public Class OBSWebsocket
         RaiseEvent Connected(Me, EventArgs.Empty)
     End Sub
 
+    ''' <summary>Closes the connection and returns once its receiving loop has ended.</summary>
     Public Sub Disconnect()
         If socket Is Nothing Then Exit Sub
         Try
@@ -62,6 +64,7 @@ Public Class OBSWebsocket
         Catch ex As Exception
         End Try
         socket.Abort()
+        receiver.Join()
     End Sub
 
     Public Function GetMediaSourceSettings(sourceName As String) As MediaSourceSettings
