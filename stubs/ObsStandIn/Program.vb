@@ -97,6 +97,7 @@ Module Program
     End Sub
 
     Private Sub Respond(requestType As String, request As JObject, answer As JObject)
+        Dim sourceName As String = request.Value(Of String)("sourceName")
         Select Case requestType
             Case "GetCurrentScene"
                 answer("name") = currentScene
@@ -104,26 +105,25 @@ Module Program
                 currentScene = request.Value(Of String)("scene-name")
                 Console.WriteLine("Scene: " & currentScene)
             Case "GetSourceSettings"
-                answer("sourceName") = request("sourceName")
-                answer("sourceSettings") = Player(request).Settings
+                answer("sourceName") = sourceName
+                answer("sourceSettings") = Player(sourceName).Settings
             Case "SetSourceSettings"
-                Load(request.Value(Of String)("sourceName"), request.Value(Of JObject)("sourceSettings"))
+                Load(sourceName, request.Value(Of JObject)("sourceSettings"))
             Case "GetMediaState"
-                Dim source As MediaPlayer = Player(request)
+                Dim source As MediaPlayer = Player(sourceName)
                 answer("mediaState") = If(source.Clock Is Nothing, "none", If(DateTime.Now - source.Started < source.Length, "playing", "ended"))
             Case "GetMediaTime"
-                Dim source As MediaPlayer = Player(request)
+                Dim source As MediaPlayer = Player(sourceName)
                 answer("timestamp") = If(source.Clock Is Nothing, 0, CLng(Math.Min((DateTime.Now - source.Started).TotalMilliseconds, source.Length.TotalMilliseconds)))
             Case "GetMediaDuration"
-                answer("mediaDuration") = CLng(Player(request).Length.TotalMilliseconds)
+                answer("mediaDuration") = CLng(Player(sourceName).Length.TotalMilliseconds)
             Case Else
                 Throw New Exception("invalid request type")
         End Select
     End Sub
 
     ''' <summary>The named media source; any name is taken as a media source with no settings yet.</summary>
-    Private Function Player(request As JObject) As MediaPlayer
-        Dim name As String = request.Value(Of String)("sourceName")
+    Private Function Player(name As String) As MediaPlayer
         SyncLock sources
             If Not sources.ContainsKey(name) Then sources(name) = New MediaPlayer
             Return sources(name)
@@ -132,7 +132,7 @@ Module Program
 
     ''' <summary>Merges the settings; a new local_file plays from 0 and its end is announced.</summary>
     Private Sub Load(name As String, settings As JObject)
-        Dim source As MediaPlayer = Player(New JObject From {{"sourceName", name}})
+        Dim source As MediaPlayer = Player(name)
         source.Settings.Merge(settings)
         Dim file As String = settings.Value(Of String)("local_file")
         If file Is Nothing Then Exit Sub
