@@ -70,7 +70,6 @@ Partial Class OpenFile
         ' 
         Label2.AutoSize = True
         Label2.Location = New Point(12, 96)
-        Label2.MinimumSize = New Size(41, 15)
         Label2.Name = "Label2"
         Label2.Size = New Size(55, 15)
         Label2.TabIndex = 3
@@ -127,7 +126,6 @@ Partial Class OpenFile
         ' 
         Label5.AutoSize = True
         Label5.Location = New Point(12, 124)
-        Label5.MinimumSize = New Size(41, 15)
         Label5.Name = "Label5"
         Label5.Size = New Size(59, 15)
         Label5.TabIndex = 9
