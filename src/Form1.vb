@@ -366,9 +366,9 @@ Public Class Form1
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim addfile As New OpenFile
         If DataGridView1.RowCount > 0 Then
-            ' The new entry's start is prefilled with the end of the last row shown, so entries
-            ' chain. With the date filter on, that is the last row of the picked day.
-            addfile.DateTimePicker1.Value = DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(2).Value
+            ' The new entry's start is prefilled with the end of the entry that the last row shows,
+            ' so entries chain. With the date filter on, that is the last row of the picked day.
+            addfile.DateTimePicker1.Value = CType(videofile(DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(4).Value), lista).endtime
         End If
         If addfile.ShowDialog = DialogResult.OK Then
             If addfile.foldermode = False Then  'single file mode

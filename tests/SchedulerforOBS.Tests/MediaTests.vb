@@ -46,6 +46,26 @@ Public Class MediaTests
     End Sub
 
     <Fact>
+    Public Sub AddSourceChainsFromTheLastEntrysEndWithItsMilliseconds()
+        Dim clip As String = Wav("clip.wav", 3)
+        Dim main As Form1 = Open(Entry(clip, Day.AddHours(10), 1))
+        main.Button2.Enabled = True ' as connecting does
+        Steps.Enqueue(Sub(window) CType(window, RecalculateTime).Button1.PerformClick())
+        main.Button3.PerformClick()
+        Steps.Enqueue(Sub(window)
+                          Dim add As OpenFile = window
+                          add.Button1.PerformClick()
+                          add.Button2.PerformClick()
+                      End Sub)
+        Steps.Enqueue(Pick(clip))
+        main.Button2.PerformClick()
+
+        Assert.Empty(Messages)
+        Assert.Equal(2, readdata().Count)
+        Assert.Equal(CType(videofile(0), lista).endtime, CType(videofile(1), lista).starttime)
+    End Sub
+
+    <Fact>
     Public Sub FolderSortModesOrderTheMediaFilesAndSumTheirDurations()
         Dim folder As String = Clips()
         Dim add As New OpenFile
