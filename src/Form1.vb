@@ -408,6 +408,7 @@ Public Class Form1
             savedata(videofile)
             showlist()
         End If
+        addfile.Dispose()
     End Sub
 
     Public Delegate Sub showlist_start_delegate()
@@ -638,6 +639,7 @@ Public Class Form1
             showlist()
             savedata(videofile)
         End If
+        start.Dispose()
     End Sub
 
     Private Sub DataGridView1_RowPostPaint(sender As Object, e As DataGridViewRowPostPaintEventArgs) Handles DataGridView1.RowPostPaint

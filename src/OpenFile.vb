@@ -132,5 +132,6 @@ Public Class OpenFile
             FileWindow.DataGridView1.Rows(idx).Cells(1).Value = s1
         Next
         FileWindow.ShowDialog()
+        FileWindow.Dispose()
     End Sub
 End Class
