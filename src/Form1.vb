@@ -72,8 +72,8 @@ Public Class Form1
                 For i As Integer = 0 To videofile.Count - 1
                     Dim playlista As lista = videofile(i)
                     ' Entries already started are left alone, so their file list and mode are not
-                    ' replaced mid-play.
-                    If playlista.starttime > Now Then
+                    ' replaced mid-play; so are folders that are gone, which keep their list.
+                    If playlista.starttime > Now And Directory.Exists(playlista.file) Then
 
                         Dim ar As New ArrayList
                         Select Case playlista.typeelement

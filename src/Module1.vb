@@ -30,32 +30,35 @@ Module Module1
     Function readdata() As ArrayList
         Dim videofile As ArrayList = New ArrayList
         If IO.File.Exists("data.txt") Then
-            Dim plikodczytu As IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader("data.txt")
-            Do Until plikodczytu.EndOfStream
-                Dim linel As New lista
-                linel.file = plikodczytu.ReadLine
-                ' The layout of the lines that follow is decided by what exists on disk at load
-                ' time, not by a stored marker.
-                If IO.File.Exists(linel.file) Then
-                    linel.typeelement = 1
-                ElseIf IO.Directory.Exists(linel.file) Then
-                    linel.typeelement = plikodczytu.ReadLine
-                    ' A folder entry always ends up with a type of at least 2.
-                    If linel.typeelement < 2 Then
-                        linel.typeelement = 2
+            Using plikodczytu As IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader("data.txt")
+                Do Until plikodczytu.EndOfStream
+                    Dim linel As New lista
+                    linel.file = plikodczytu.ReadLine
+                    ' savedata follows a folder entry's path with its type, count and file lines and
+                    ' a file entry's with its start, so a number there marks a folder, even one that
+                    ' is gone from the disk.
+                    Dim linia As String = plikodczytu.ReadLine
+                    If IO.File.Exists(linel.file) Then
+                        linel.typeelement = 1
+                    ElseIf IsNumeric(linia) Then
+                        linel.typeelement = linia
+                        ' A folder entry always ends up with a type of at least 2.
+                        If linel.typeelement < 2 Then
+                            linel.typeelement = 2
+                        End If
+                        linel.mode = 0
+                        ' Reads as many lines as the stored count. A count of 0 reads none.
+                        For i = 0 To CInt(CStr(CInt(plikodczytu.ReadLine)) - 1)
+                            linel.addfolderfile = plikodczytu.ReadLine
+                        Next
+                        linia = plikodczytu.ReadLine
                     End If
-                    linel.mode = 0
-                    ' Reads as many lines as the stored count. A count of 0 reads none.
-                    For i = 0 To CInt(CStr(CInt(plikodczytu.ReadLine)) - 1)
-                        linel.addfolderfile = plikodczytu.ReadLine
-                    Next
-                End If
-                linel.starttime = plikodczytu.ReadLine
-                linel.endtime = plikodczytu.ReadLine
+                    linel.starttime = linia
+                    linel.endtime = plikodczytu.ReadLine
 
-                videofile.Add(linel)
-            Loop
-            plikodczytu.Close()
+                    videofile.Add(linel)
+                Loop
+            End Using
         End If
         Return videofile
     End Function

@@ -173,7 +173,7 @@ Public Class MediaTests
         Dim main As Form1 = Open(Entry(Path.GetFullPath("started"), Now.AddHours(-1), 7200, 5, {Wav("started/x.wav", 1)}),
                                  Entry(Path.GetFullPath("grows"), start, 5, 3, {Wav("grows/a.wav", 2), Wav("grows/b.wav", 3)}),
                                  Entry(Path.GetFullPath("shrinks"), start.AddSeconds(5), 5, 4, {Wav("shrinks/d.wav", 2), Wav("shrinks/e.wav", 3)}),
-                                 Entry("after", start.AddSeconds(10), 60))
+                                 Entry("after", start.AddSeconds(10), 60), Entry(Path.GetFullPath("gone"), start.AddSeconds(70), 5, 3, {"x.wav"}))
         Wav("started/y.wav", 1)
         Wav("grows/c.wav", 4)
         File.Delete("shrinks/e.wav")
@@ -184,7 +184,8 @@ Public Class MediaTests
         Assert.Equal({"x.wav"}, Names(saved(0).getfolderfiles))
         Assert.Equal({"a.wav", "b.wav", "c.wav"}, Names(saved(1).getfolderfiles))
         Assert.Equal({"d.wav"}, Names(saved(2).getfolderfiles))
-        Assert.Equal({start.AddSeconds(9), start.AddSeconds(11), start.AddSeconds(71)}, saved.Skip(1).Select(Function(e) e.endtime))
+        Assert.Equal({"x.wav"}, Names(saved(4).getfolderfiles))
+        Assert.Equal({start.AddSeconds(9), start.AddSeconds(11), start.AddSeconds(71), start.AddSeconds(76)}, saved.Skip(1).Select(Function(e) e.endtime))
         Assert.Equal(start.AddSeconds(9), saved(2).starttime)
     End Sub
 End Class
