@@ -581,7 +581,8 @@ Public Class Form1
     Function getduration(ByVal filename As String) As TimeSpan
         Dim sumtime As TimeSpan
         If File.Exists(filename) Then
-            sumtime = TimeSpan.Parse(Microsoft.WindowsAPICodePack.Shell.ShellObject.FromParsingName(filename).Properties.System.Media.Duration.FormatForDisplay(Microsoft.WindowsAPICodePack.Shell.PropertySystem.PropertyDescriptionFormatOptions.None))
+            ' A file whose duration cannot be read counts as none.
+            TimeSpan.TryParse(Microsoft.WindowsAPICodePack.Shell.ShellObject.FromParsingName(filename).Properties.System.Media.Duration.FormatForDisplay(Microsoft.WindowsAPICodePack.Shell.PropertySystem.PropertyDescriptionFormatOptions.None), sumtime)
         End If
         Return sumtime
     End Function
@@ -602,12 +603,12 @@ Public Class Form1
                     tmp1.starttime = tmp
                     Select Case tmp1.typeelement
                         Case 1
-                            Dim duration = TimeSpan.Parse(Microsoft.WindowsAPICodePack.Shell.ShellObject.FromParsingName(tmp1.file).Properties.System.Media.Duration.FormatForDisplay(Microsoft.WindowsAPICodePack.Shell.PropertySystem.PropertyDescriptionFormatOptions.None))
+                            Dim duration = getduration(tmp1.file)
                             tmp1.endtime = tmp.Add(duration)
                             tmp = tmp.Add(duration)
                         Case 2, 3, 4, 5
                             For Each ft As String In tmp1.getfolderfiles
-                                Dim duration = TimeSpan.Parse(Microsoft.WindowsAPICodePack.Shell.ShellObject.FromParsingName(ft).Properties.System.Media.Duration.FormatForDisplay(Microsoft.WindowsAPICodePack.Shell.PropertySystem.PropertyDescriptionFormatOptions.None))
+                                Dim duration = getduration(ft)
                                 tmp = tmp.Add(duration)
                             Next
                             tmp1.mode = 0
@@ -622,12 +623,12 @@ Public Class Form1
                     tmp1.starttime = tmp
                     Select Case tmp1.typeelement
                         Case 1
-                            Dim duration = TimeSpan.Parse(Microsoft.WindowsAPICodePack.Shell.ShellObject.FromParsingName(tmp1.file).Properties.System.Media.Duration.FormatForDisplay(Microsoft.WindowsAPICodePack.Shell.PropertySystem.PropertyDescriptionFormatOptions.None))
+                            Dim duration = getduration(tmp1.file)
                             tmp1.endtime = tmp.Add(duration)
                             tmp = tmp.Add(duration)
                         Case 2, 3, 4, 5
                             For Each ft As String In tmp1.getfolderfiles
-                                Dim duration = TimeSpan.Parse(Microsoft.WindowsAPICodePack.Shell.ShellObject.FromParsingName(ft).Properties.System.Media.Duration.FormatForDisplay(Microsoft.WindowsAPICodePack.Shell.PropertySystem.PropertyDescriptionFormatOptions.None))
+                                Dim duration = getduration(ft)
                                 tmp = tmp.Add(duration)
                             Next
                             tmp1.mode = 0

@@ -19,8 +19,9 @@ Public Class OpenFile
             Dim p = ShellObject.FromParsingName(fdialog.FileName)
             Dim pv As PropertySystem.ShellProperty(Of System.Nullable(Of System.UInt64)) = p.Properties.System.Media.Duration
             Dim s As String = pv.FormatForDisplay(PropertySystem.PropertyDescriptionFormatOptions.None)
-            ' The display text is parsed as a TimeSpan, e.g. "00:03:25" gives 3 min 25 s.
-            duration1 = TimeSpan.Parse(pv.FormatForDisplay(PropertySystem.PropertyDescriptionFormatOptions.None))
+            ' The display text is parsed as a TimeSpan, e.g. "00:03:25" gives 3 min 25 s. A file
+            ' whose duration cannot be read is not taken, so Save still asks for a video file.
+            If Not TimeSpan.TryParse(s, duration1) Then Exit Sub
             Label5.Text = "Duration:" + s
             gotfile = True
             DateTimePicker2.Value = DateTimePicker1.Value.Add(duration1)

@@ -19,11 +19,14 @@ Public Class MediaTests
     <Fact>
     Public Sub AddFileTakesItsDurationRefusesBadInputAndSaves()
         Dim clip As String = Wav("clip.wav", 3)
+        File.WriteAllText("notes.txt", "not media")
         Dim main As Form1 = Open(Entry("other", Day.AddHours(10), 10))
         main.Button2.Enabled = True ' as connecting does
         Dim stopTime As Date
         Steps.Enqueue(Sub(window)
                           Dim add As OpenFile = window
+                          add.Button2.PerformClick()
+                          add.Button1.PerformClick()
                           add.Button2.PerformClick()
                           add.Button1.PerformClick()
                           add.DateTimePicker1.Value = Day.AddHours(10).AddSeconds(5)
@@ -32,10 +35,11 @@ Public Class MediaTests
                           stopTime = add.DateTimePicker2.Value
                           add.Button2.PerformClick()
                       End Sub)
+        Steps.Enqueue(Pick(Path.GetFullPath("notes.txt")))
         Steps.Enqueue(Pick(clip))
         main.Button2.PerformClick()
 
-        Assert.Equal({"Please select video file", "Check date and time"}, Messages)
+        Assert.Equal({"Please select video file", "Please select video file", "Check date and time"}, Messages)
         Assert.Equal(Day.AddHours(10).AddSeconds(13), stopTime)
         Dim saved As lista = readdata()(1)
         Assert.Equal(clip, saved.file)
@@ -137,7 +141,7 @@ Public Class MediaTests
     Public Sub RecalculateLaysEntriesBackToBackFromThePickedTime()
         Dim folder As String = Clips()
         Dim clip As String = Wav("clip.wav", 5)
-        Dim main As Form1 = Open(Entry(clip, Day.AddHours(8), 1), Entry(folder, Day.AddHours(9), 1, 2, {folder & "/a.wav", folder & "/c.wav"}),
+        Dim main As Form1 = Open(Entry(clip, Day.AddHours(8), 1), Entry(folder, Day.AddHours(9), 1, 2, {folder & "/a.wav", folder & "/notes.txt", folder & "/c.wav"}),
                                  Entry(clip, Day.AddDays(2), 1))
         CType(videofile(1), lista).mode = 1
         Dim recalculate = Sub(start As Date)
