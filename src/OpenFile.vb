@@ -43,7 +43,8 @@ Public Class OpenFile
             Exit Sub
         End If
         For Each p As lista In videofile
-            If p.find(DateTimePicker1.Value) Then
+            ' Refused when the new entry starts inside another, at its start, or runs across it.
+            If p.find(DateTimePicker1.Value) Or DateTimePicker1.Value = p.starttime Or (DateTimePicker1.Value < p.starttime And DateTimePicker2.Value > p.starttime) Then
                 MessageBox.Show("Check date and time")
                 Exit Sub
             End If

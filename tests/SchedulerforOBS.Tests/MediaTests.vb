@@ -29,8 +29,10 @@ Public Class MediaTests
                           add.Button1.PerformClick()
                           add.Button2.PerformClick()
                           add.Button1.PerformClick()
-                          add.DateTimePicker1.Value = Day.AddHours(10).AddSeconds(5)
-                          add.Button2.PerformClick()
+                          For Each refused In {5, 0, -2}
+                              add.DateTimePicker1.Value = Day.AddHours(10).AddSeconds(refused)
+                              add.Button2.PerformClick()
+                          Next
                           add.DateTimePicker1.Value = Day.AddHours(10).AddSeconds(10)
                           stopTime = add.DateTimePicker2.Value
                           add.Button2.PerformClick()
@@ -39,7 +41,7 @@ Public Class MediaTests
         Steps.Enqueue(Pick(clip))
         main.Button2.PerformClick()
 
-        Assert.Equal({"Please select video file", "Please select video file", "Check date and time"}, Messages)
+        Assert.Equal({"Please select video file", "Please select video file", "Check date and time", "Check date and time", "Check date and time"}, Messages)
         Assert.Equal(Day.AddHours(10).AddSeconds(13), stopTime)
         Dim saved As lista = readdata()(1)
         Assert.Equal(clip, saved.file)
