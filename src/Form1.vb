@@ -571,7 +571,10 @@ Public Class Form1
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         If DataGridView1.SelectedRows.Count = 1 Then
             ' Later entries keep their times, so removing one leaves a gap in the schedule.
-            videofile.RemoveAt(DataGridView1.SelectedRows(0).Cells(4).Value)
+            Dim usun As Integer = DataGridView1.SelectedRows(0).Cells(4).Value
+            videofile.RemoveAt(usun)
+            ' The entry on air moves up one place when an entry before it goes.
+            If usun < tmplayer Then tmplayer -= 1
             savedata(videofile)
             showlist()
         End If

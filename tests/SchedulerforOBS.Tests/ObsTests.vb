@@ -61,6 +61,20 @@ Public Class ObsTests
     End Sub
 
     <Fact>
+    Public Sub DeletingAnEarlierEntryKeepsFollowingTheEntryOnAir()
+        StartObs()
+        Dim folder As String = Directory.CreateDirectory("clips").FullName
+        Dim files As String() = {Wav("clips/one.wav", 2), Wav("clips/two.wav", 1)}
+        Dim main As Form1 = Open(Entry("earlier", Now.AddDays(-1), 60), Entry(folder, Soon(), 3, 2, files), Entry("later", Now.AddDays(1), 60))
+        Connect(main)
+        Assert.True(WaitFor(Function() Told().Contains("Scene: Scene1")))
+
+        main.DataGridView1.CurrentCell = main.DataGridView1.Rows(0).Cells(1)
+        main.Button6.PerformClick()
+        Assert.True(WaitFor(Function() Told().Contains("Scene: Scene2")))
+    End Sub
+
+    <Fact>
     Public Sub ConnectResumesTheEntryThatObsPlaysAndFollowsItsEnd()
         StartObs()
         Dim clip As String = Wav("clip.wav", 3)
