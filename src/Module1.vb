@@ -6,17 +6,15 @@ Module Module1
     Sub savedata(ByVal videofile As ArrayList)
         ' False overwrites the whole file. The path is relative to the current working directory.
         Dim plikzapisu As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter("data.txt", False)
-        For Each element In videofile
-            Dim linel As lista = element
+        For Each linel As lista In videofile
             plikzapisu.WriteLine(linel.file)
             ' Only types 2 to 5 get the type, count and file lines. Any other type writes just
             ' path, start and end.
             If linel.typeelement = 2 Or linel.typeelement = 3 Or linel.typeelement = 4 Or linel.typeelement = 5 Then
                 plikzapisu.WriteLine(linel.typeelement)
                 plikzapisu.WriteLine(linel.getfolderfiles.Count)
-                For Each orderfile In linel.getfolderfiles
-                    Dim orderfilelocal As String = orderfile
-                    plikzapisu.WriteLine(orderfilelocal)
+                For Each orderfile As String In linel.getfolderfiles
+                    plikzapisu.WriteLine(orderfile)
                 Next
             End If
             ' Dates are written as text in the current culture format and parsed back the same
@@ -48,7 +46,7 @@ Module Module1
                         End If
                         linel.mode = 0
                         ' Reads as many lines as the stored count. A count of 0 reads none.
-                        For i = 0 To CInt(CStr(CInt(plikodczytu.ReadLine)) - 1)
+                        For i = 0 To CInt(plikodczytu.ReadLine) - 1
                             linel.addfolderfile = plikodczytu.ReadLine
                         Next
                         linia = plikodczytu.ReadLine
