@@ -210,7 +210,7 @@ Public Class Form1
     End Sub
     Sub obs_exit(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
-    Sub obs_mediaend(sender As OBSWebsocketDotNet.OBSWebsocket, sourcename As String, sourceking As String)
+    Sub obs_mediaend(sender As OBSWebsocketDotNet.OBSWebsocket, sourcename As String, sourcekind As String)
         ' Only the end of the source on air counts: TextBox4 with statussceny 1, TextBox5 with 2.
         ' Ends reported by the other source are ignored.
         If statussceny = 1 Then
