@@ -1,4 +1,4 @@
-''' <summary>Jobs 3, 4, 5, 11 and 13: entries whose lengths come from their media files.</summary>
+''' <summary>Adding, listing, retiming and refreshing entries whose lengths come from their media.</summary>
 Public Class MediaTests
     Inherits UiTest
 

@@ -1,4 +1,4 @@
-''' <summary>Jobs 2, 6, 7 and 8: the program commands the stand-in OBS that each test starts.</summary>
+''' <summary>Connecting, playing and resuming: the program commands the stand-in OBS that each test starts.</summary>
 Public Class ObsTests
     Inherits UiTest
 

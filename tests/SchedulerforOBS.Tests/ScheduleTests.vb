@@ -1,4 +1,4 @@
-''' <summary>Jobs 1, 9, 10 and 12: the start and the schedule's own editing.</summary>
+''' <summary>The start and the schedule's own editing: moving, deleting and filtering by date.</summary>
 Public Class ScheduleTests
     Inherits UiTest
 
